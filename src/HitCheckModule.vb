@@ -99,6 +99,8 @@ Module HitCheckModule
                             playPhrase(ValiableAndConstModule.PHRASE_OVER)
                             Func = ValiableAndConstModule.FUNC_GAMEOVER
                         End If
+                        ' The ball is gone and the coins are new, so no other coin can be hit.
+                        Exit For
                     End If
                 End If
             Next

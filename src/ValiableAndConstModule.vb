@@ -42,15 +42,19 @@ Module ValiableAndConstModule
 
     ' 設定など
     ' ウィンドウモード設定
-    Public WindowMode As Integer
+    Public WindowMode As Integer = DTRUE
     ''' <summary>
     ''' Set as the window caption after DxLib_Init.
     ''' </summary>
-    Public sTitle As String
+    Public sTitle As String = "Senen"
     ''' <summary>
     ''' Current state, read once per frame by Main.
     ''' </summary>
     Public Func As Integer
 
     Public vGameOverCnt As Integer
+    ''' <summary>
+    ''' Set to 1 when a round starts and raised by LevelUp. MakeBlock makes one block more than it.
+    ''' </summary>
+    Public vLevel As Integer
 End Module
