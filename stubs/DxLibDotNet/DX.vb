@@ -28,6 +28,19 @@ Public NotInheritable Class DX
     Private Shared ReadOnly graphs As New List(Of Image)
     Private Shared ReadOnly sounds As New List(Of String)
     Private Shared ReadOnly random As New Random()
+    ' Makes black (0,0,0) transparent when DrawGraph's transFlag is TRUE.
+    Private Shared ReadOnly blackKey As New ImageAttributes()
+
+    Shared Sub New()
+        blackKey.SetColorKey(Color.Black, Color.Black)
+    End Sub
+
+    ''' <summary>
+    ''' DxLib's paths use ""; the local file system may not.
+    ''' </summary>
+    Private Shared Function LocalName(fileName As String) As String
+        Return fileName.Replace("\"c, Path.DirectorySeparatorChar)
+    End Function
 
     Public Shared Function ChangeWindowMode(flag As Integer) As Integer
         windowMode = flag
@@ -96,17 +109,15 @@ Public NotInheritable Class DX
     End Function
 
     Public Shared Function LoadGraph(fileName As String) As Integer
-        Dim localName As String = fileName.Replace("\"c, Path.DirectorySeparatorChar)
-        If Not File.Exists(localName) Then Return -1
-        graphs.Add(New Bitmap(localName))
+        If Not File.Exists(LocalName(fileName)) Then Return -1
+        graphs.Add(New Bitmap(LocalName(fileName)))
         Return graphs.Count - 1
     End Function
 
     Public Shared Function DrawGraph(x As Integer, y As Integer, grHandle As Integer, transFlag As Integer) As Integer
         Dim img As Image = graphs(grHandle)
-        Dim attributes As New ImageAttributes()
-        If transFlag <> 0 Then attributes.SetColorKey(Color.Black, Color.Black)
-        screen.DrawImage(img, New Rectangle(x, y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attributes)
+        screen.DrawImage(img, New Rectangle(x, y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel,
+                         If(transFlag <> 0, blackKey, Nothing))
         Return 0
     End Function
 
@@ -117,7 +128,7 @@ Public NotInheritable Class DX
     End Function
 
     Public Shared Function LoadSoundMem(fileName As String) As Integer
-        If Not File.Exists(fileName.Replace("\"c, Path.DirectorySeparatorChar)) Then Return -1
+        If Not File.Exists(LocalName(fileName)) Then Return -1
         sounds.Add(fileName)
         Return sounds.Count - 1
     End Function
