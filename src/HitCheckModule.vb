@@ -63,6 +63,8 @@ Module HitCheckModule
                             Func = ValiableAndConstModule.FUNC_GAMEOVER
                         End If
                         replaceItem()
+                        ' The ball is gone and the blocks are new, so no other block can be hit.
+                        Exit For
                     End If
                 End If
             Next

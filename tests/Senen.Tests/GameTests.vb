@@ -166,11 +166,28 @@ Public Class GameTests
         Loop Until Func = FUNC_GAMEOVER
     End Sub
 
+    ''' <summary>
+    ''' Then, on the last HP and with eleven blocks, the blocks made after a hit often lie where the
+    ''' ball was; still each shot ends the round once.
+    ''' </summary>
     <Fact>
     Public Sub BlockHitLosesTheBallAndGainsNothing()
         Aim(AddressOf MakeBlock, Function() BlockY(0))
         Fly()
         Assert.Equal({0, 5, FUNC_MAIN}, {vScore, ManPow(), Func})
+        For i = 1 To 5
+            damageMan()
+        Next
+        vLevel = 10
+        Dim played As New StringWriter()
+        Dim stdout As TextWriter = Console.Out
+        Console.SetOut(played)
+        For n = 1 To 100
+            Aim(AddressOf MakeBlock, Function() BlockY(0))
+            Fly()
+        Next
+        Console.SetOut(stdout)
+        Assert.Equal(100, played.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Length)
     End Sub
 
     <Fact>
