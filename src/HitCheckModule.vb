@@ -164,17 +164,18 @@ Module HitCheckModule
                             gainScore(wRand)
                     End Select
 
-                    ' Checked here because damageMan can take the last HP.
-                    If (ManPow() <= 0) Then
-                        ValiableAndConstModule.vGameOverCnt = ValiableAndConstModule.GAMEOVER_START
-                        playPhrase(ValiableAndConstModule.PHRASE_OVER)
-                        Func = ValiableAndConstModule.FUNC_GAMEOVER
-                    End If
                     EraseShot()
                     EraseMystery()
 
                     AfterHit()
                     replaceItem()
+                    ' Checked after AfterHit, as for a coin, so game over wins over the clear screen.
+                    ' damageMan can take the last HP.
+                    If (ManPow() <= 0) Then
+                        ValiableAndConstModule.vGameOverCnt = ValiableAndConstModule.GAMEOVER_START
+                        playPhrase(ValiableAndConstModule.PHRASE_OVER)
+                        Func = ValiableAndConstModule.FUNC_GAMEOVER
+                    End If
                 End If
             End If
         End If

@@ -36,7 +36,7 @@ Public NotInheritable Class DX
     End Sub
 
     ''' <summary>
-    ''' DxLib's paths use ""; the local file system may not.
+    ''' DxLib's paths use "\"; the local file system may not.
     ''' </summary>
     Private Shared Function LocalName(fileName As String) As String
         Return fileName.Replace("\"c, Path.DirectorySeparatorChar)

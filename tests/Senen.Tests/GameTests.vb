@@ -144,8 +144,8 @@ Public Class GameTests
     End Sub
 
     ''' <summary>
-    ''' From 1 HP: full HP, the last HP lost (which ends the round), 100 to 400 points, or nothing.
-    ''' Repeats until the roll takes the last HP.
+    ''' From 1 HP, as the fifth item hit: full HP, the last HP lost (which ends the round before the
+    ''' level), 100 to 400 points, or nothing. Repeats until the roll takes the last HP.
     ''' </summary>
     <Fact>
     Public Sub MysteryHitGivesOneOutcomeAndEndsTheRoundAt0HP()
@@ -154,6 +154,7 @@ Public Class GameTests
             Func = FUNC_MAIN
             For i = 1 To 4
                 damageMan()
+                AfterHit()
             Next
             Aim(AddressOf MakeMystery, AddressOf MysteryY)
             Fly()
@@ -161,7 +162,7 @@ Public Class GameTests
                 ManPow() = 5 And vScore = 0,
                 ManPow() = 0 And vScore = 0 And Func = FUNC_GAMEOVER,
                 ManPow() = 1 And {100, 200, 300, 400}.Contains(vScore),
-                ManPow() = 1 And vScore = 0 And Func = FUNC_MAIN}
+                ManPow() = 1 And vScore = 0 And Func = FUNC_CLEAR}
             Assert.Single(outcomes, True)
         Loop Until Func = FUNC_GAMEOVER
     End Sub
