@@ -9,12 +9,11 @@ Module SoundModule
     Private phraseHnd(1) As Integer
 
     Public Sub loadSoundMaterial()
-        seHnd(0) = DX.LoadSoundMem("m\fire.wav")
-        seHnd(1) = DX.LoadSoundMem("m\money.wav")
-        seHnd(2) = DX.LoadSoundMem("m\potion.wav")
-        seHnd(3) = DX.LoadSoundMem("m\mystery.wav")
-        ' PHRASE_OVER is 1, so the game-over clip goes in slot 1.
-        phraseHnd(1) = DX.LoadSoundMem("m\gameover.wav")
+        seHnd(ValiableAndConstModule.SE_FIRE) = DX.LoadSoundMem("m\fire.wav")
+        seHnd(ValiableAndConstModule.SE_MONEY) = DX.LoadSoundMem("m\money.wav")
+        seHnd(ValiableAndConstModule.SE_POT) = DX.LoadSoundMem("m\potion.wav")
+        seHnd(ValiableAndConstModule.SE_MYS) = DX.LoadSoundMem("m\mystery.wav")
+        phraseHnd(ValiableAndConstModule.PHRASE_OVER) = DX.LoadSoundMem("m\gameover.wav")
     End Sub
 
     Public Sub playSE(p As Integer)
