@@ -70,7 +70,7 @@ Module MainModule
         DrawTitle()
         drawScore()
         ' A round starts on any frame where this pad bit is set.
-        If (DX.GetJoypadInputState(DX.DX_INPUT_KEY_PAD1) And &H2000) Then
+        If (DX.GetJoypadInputState(DX.DX_INPUT_KEY_PAD1) And DX.PAD_INPUT_10) Then
             Func = ValiableAndConstModule.FUNC_PLAYINIT
         End If
     End Sub

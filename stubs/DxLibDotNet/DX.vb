@@ -13,10 +13,11 @@ Public NotInheritable Class DX
     Public Const PAD_INPUT_DOWN As Integer = &H1
     Public Const PAD_INPUT_UP As Integer = &H8
     Public Const PAD_INPUT_A As Integer = &H10
+    Public Const PAD_INPUT_10 As Integer = &H2000
 
-    ' Keys that set the pad bits: Down, Up, Z (PAD_INPUT_A) and Space (PAD_INPUT_10, &H2000).
+    ' Keys that set the pad bits: Down, Up, Z (PAD_INPUT_A) and Space (PAD_INPUT_10).
     Private Shared ReadOnly padKeys As New Dictionary(Of Keys, Integer) From {
-        {Keys.Down, PAD_INPUT_DOWN}, {Keys.Up, PAD_INPUT_UP}, {Keys.Z, PAD_INPUT_A}, {Keys.Space, &H2000}}
+        {Keys.Down, PAD_INPUT_DOWN}, {Keys.Up, PAD_INPUT_UP}, {Keys.Z, PAD_INPUT_A}, {Keys.Space, PAD_INPUT_10}}
 
     Private Shared windowMode As Integer = 1
     Private Shared window As Form
