@@ -81,8 +81,8 @@ Public Class Sprite
             Dim tH As Integer
             ' Fills tW and tH by reference.
             DX.GetGraphSize(fHandle, tW, tH)
-            fW = CDbl(tW)
-            fH = CDbl(tH)
+            fW = tW
+            fH = tH
         End Set
     End Property
 
